@@ -118,7 +118,12 @@ Public Class Form1
 
         Catch e As Exception
             Console.WriteLine(e.Message)
-            VisualizzaMessaggiServer(e.Message)
+            ' When the window has been closed there is no list left to show the message in.
+            Try
+                VisualizzaMessaggiServer(e.Message)
+            Catch ex As Exception
+                Console.WriteLine(ex.Message)
+            End Try
         End Try
 
     End Sub
@@ -150,6 +155,12 @@ Public Class Form1
         Catch ex As Exception
             Console.WriteLine(ex.Message)
             VisualizzaMessaggiServer(ex.Message)
+            ' A start that fails after the file was created (say, on a port in use) closes it, so
+            ' the same name can be used again.
+            If Not sw Is Nothing Then
+                sw.Close()
+                sw = Nothing
+            End If
         End Try
 
     End Sub
@@ -159,6 +170,10 @@ Public Class Form1
             ' receivingUdpClient is Nothing if Start was never pressed, and that case lands in the
             ' Catch.
             receivingUdpClient.Close()
+            ' Closing the file puts its values on disk; after Stop it is Nothing.
+            If Not sw Is Nothing Then
+                sw.Close()
+            End If
         Catch ex As Exception
             Console.WriteLine(ex.Message)
         End Try

@@ -86,13 +86,30 @@ Public Class Form1Tests
     End Sub
 
     <Fact>
-    Public Sub PortaNotANumberListsTheErrorAndCloseWithoutStartIsCaught()
+    Public Sub PortaNotANumberOrInUseListsTheErrorAndCloseWithOrWithoutStartIsCaught()
         Dim form As Form1 = Avvia("abc", "abc")
         Assert.Equal({"Server -> Conversion from string ""abc"" to type 'Integer' is not valid."}, Elenco(form))
         Assert.True(form.Button1.Enabled)
         Assert.False(form.Button2.Enabled)
         form.Close()
         Assert.True(form.IsDisposed)
+
+        ' The retry after a port in use gets the same file, and closing while receiving ends the
+        ' receive thread and puts the file's values on disk.
+        Using occupata As New Socket(AddressFamily.InterNetwork, SocketType.Dgram, ProtocolType.Udp)
+            occupata.ExclusiveAddressUse = True
+            occupata.Bind(New Net.IPEndPoint(Net.IPAddress.Any, 18884))
+            form = Avvia("18884", "busy")
+            Assert.True(form.Button1.Enabled)
+        End Using
+        form.Button1.PerformClick()
+        Assert.False(form.Button1.Enabled)
+        Invia(18884, 22, 16, 2)
+        Attendi(Function() form.ListBox1.Items.Contains("Server -> 528"))
+        form.Close()
+        Attendi(Function() Not form.ThreadReceive.IsAlive)
+        Assert.False(form.ThreadReceive.IsAlive)
+        Assert.Equal({"528"}, IO.File.ReadAllLines("busy.txt"))
     End Sub
 
     <Fact>
